@@ -964,7 +964,7 @@ Partial Class EMR_ConsultDiagnosis
                         objIPConsult.TRSlno = Request("TrSlno")
                         objIPConsult.VisitDate = AdmitDate
                         objIPConsult.UserCode = Session("UserCode")
-                        objIPConsult.IPOthrDiagnosis = txtOtherDiagnosis.Value.Replace("'", "''")
+                        objIPConsult.IPOthrDiagnosis = txtOtherDiagnosis.Value
                         If objReturnSingle.Count > 0 Or hidDiagCount.Value > 0 Or txtOtherDiagnosis.Value <> "" Or objReturnSingleAll.Count > 0 Or (Request("TabularOtherAdv") = "Y" AndAlso rptOtherAdv.Items.Count = 0) Then
                             If objIpDiagnosisBll.Save(objReturnSingle, objIPConsult, objReturnSingleAll) Then
                                 RunScript("ShowSuccess();")
@@ -999,7 +999,7 @@ Partial Class EMR_ConsultDiagnosis
                                 .OtherDiagnosis = txtOtherDiagnosis.Value
                                 .PT_NO = Request("Pt_No")
                                 .US_CODE = Session("UserCode")
-                                .OtherDiagnosis = txtOtherDiagnosis.Value.Replace("'", "''")
+                                .OtherDiagnosis = txtOtherDiagnosis.Value
                                 .IPD_disc = verifydate
                                 dtGetPatAge = objDischargeDiagnosisBll.GetPatAge(Request("pt_no"))
                                 If dtGetPatAge.Rows.Count > 0 Then
@@ -1096,7 +1096,7 @@ Partial Class EMR_ConsultDiagnosis
                 Dim status = objIpDischargeBll.CheckDischarge(Request("IPNo"))
                 If status <> "" Then
                     RunScript("ShowError('Warning','Patient Already Discharged');")
-                    RunScript("$('#btnSave').attr('disabled', 'disabled'); ", True)
+                    RunScript("$('#btSave').attr('disabled', 'disabled'); ", True)
                     Exit Sub
                 End If
             End If
@@ -1182,6 +1182,7 @@ Partial Class EMR_ConsultDiagnosis
         Try
             drSettings = bllSettings.GetDoctorSettings(Request("DoCode"))
             If Request("CallFrom") = "InsuranceDL" Or Request("CallFrom") = "EclaimDL" Then
+                Return True
             Else
                 If drSettings.DoctorDiagMandatory = "Y" Then
                     For i = 0 To rptItemSelection.Items.Count - 1

@@ -274,9 +274,7 @@ Partial Public Class emr_consultdiagnosis_aspx
         Dim Container As RepeaterItem
         Dim target As HtmlInputHidden = CType(sender, HtmlInputHidden)
         Container = CType(target.BindingContainer, RepeaterItem)
-        ' TxtCatCode and txtICD are both bound from ICD_CODE, so on first render they always hold
-        ' the same value.
-        target.Value = System.Convert.ToString(Container.DataItem("ICD_CODE"), CultureInfo.CurrentCulture)
+        target.Value = System.Convert.ToString(Container.DataItem("DGCAT_CODE"), CultureInfo.CurrentCulture)
     End Sub
 
     <System.Diagnostics.DebuggerNonUserCode()>
