@@ -21,8 +21,11 @@ Public Class SignIn
             context.Session("UserCode") = context.Request.Form("UserCode")
             context.Session("UserName") = context.Request.Form("UserName")
             context.Session("HoCode") = context.Request.Form("HoCode")
-            If String.IsNullOrEmpty(returnUrl) OrElse Not returnUrl.StartsWith("/") Then returnUrl = "/"
-            context.Response.Redirect(returnUrl)
+            If Not String.IsNullOrEmpty(returnUrl) AndAlso returnUrl.StartsWith("/") Then
+                context.Response.Redirect(returnUrl)
+            Else
+                context.Response.Write("Signed in as " & HttpUtility.HtmlEncode(context.Request.Form("UserCode")))
+            End If
             Return
         End If
         context.Response.ContentType = "text/html"

@@ -54,6 +54,15 @@ Public Class PageClient
         Return If(last, names.Last(), names.First())
     End Function
 
+    ''' <summary>Changes to post: pairs of a field id (its name's last part, the footer's when repeated) and a value.</summary>
+    Public Function Footer(ByVal ParamArray idsAndValues As String()) As Dictionary(Of String, String)
+        Dim changes As New Dictionary(Of String, String)
+        For i As Integer = 0 To idsAndValues.Length - 1 Step 2
+            changes(Name(idsAndValues(i), True)) = idsAndValues(i + 1)
+        Next
+        Return changes
+    End Function
+
     ''' <summary>The values of every field whose name ends with the given id, in page order.</summary>
     Public Function Values(ByVal id As String) As List(Of String)
         Return Fields.Where(Function(f) f.Key.EndsWith("$" & id) OrElse f.Key = id).Select(Function(f) f.Value).ToList()
