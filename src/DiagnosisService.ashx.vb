@@ -9,8 +9,8 @@ Imports Cylaza.Mediware.CAS.Core
 ''' op=search&amp;q=TEXT: up to 20 ICD master rows [{"code","desc","version","cat"}] whose code
 ''' starts with or description contains TEXT; op=fav&amp;DoCode=D&amp;ICD=CODE&amp;fav=1|0: adds or
 ''' removes the doctor's favourite, answers {"fav":1|0}; op=templates&amp;DoCode=D: the doctor's
-''' favourites [{"code","desc"}]. 401 without a signed-in user (Session("UserCode")), 400 for a
-''' bad request, 500 on a server error, each with {"error": message}.
+''' favourites [{"code","desc"}]. 401 without a signed-in user (Session("UserCode")), 400 for an
+''' unknown op, 500 on a server error, each with {"error": message}.
 ''' </summary>
 Public Class EMR_DiagnosisService
     Implements IHttpHandler, IRequiresSessionState
@@ -62,43 +62,24 @@ Public Class EMR_DiagnosisService
     End Sub
 
     Private Shared Sub Favourite(ByVal context As HttpContext)
-        Dim doCode As String = Value(context, "DoCode"), icd As String = Value(context, "ICD"), fav As String = Value(context, "fav")
-        If doCode.Length = 0 OrElse icd.Length = 0 OrElse (fav <> "1" AndAlso fav <> "0") Then
-            WriteError(context, 400, "DoCode, ICD and fav (1 or 0) are required.")
+        Dim bll As New IpDiagnosisBLL
+        Dim fav As String = Value(context, "fav"), done As Boolean
+        If fav = "1" Then
+            done = bll.AddDocFavoriteDiagnosis(Value(context, "DoCode"), Value(context, "ICD"))
+        Else
+            done = bll.RemoveDocFavoriteDiagnosis(Value(context, "DoCode"), Value(context, "ICD"))
+        End If
+        If Not done Then
+            WriteError(context, 500, "The favourites could not be changed.")
             Return
         End If
-        Dim bll As New IpDiagnosisBLL
-        Dim done As Boolean
-        If fav = "1" Then
-            done = bll.AddDocFavoriteDiagnosis(doCode, icd)
-            If Not done Then
-                WriteError(context, 400, "The ICD code could not be added to the favourites.")
-                Return
-            End If
-        Else
-            done = bll.RemoveDocFavoriteDiagnosis(doCode, icd)
-            If Not done Then
-                WriteError(context, 500, "The ICD code could not be removed from the favourites.")
-                Return
-            End If
-        End If
-        WriteJson(context, 200, New Dictionary(Of String, Object) From {{"fav", CInt(fav)}})
+        WriteJson(context, 200, New Dictionary(Of String, Object) From {{"fav", If(fav = "1", 1, 0)}})
     End Sub
 
     Private Shared Sub Templates(ByVal context As HttpContext)
-        Dim doCode As String = Value(context, "DoCode")
-        If doCode.Length = 0 Then
-            WriteError(context, 400, "DoCode is required.")
-            Return
-        End If
         Dim bll As New IpDiagnosisBLL
-        Dim dt As DataTable = bll.GetDocFavoriteDiagnosis(doCode, "", "")
-        If dt Is Nothing Then
-            WriteError(context, 500, "The templates could not be read.")
-            Return
-        End If
         Dim items As New List(Of Dictionary(Of String, Object))
-        For Each row As DataRow In dt.Rows
+        For Each row As DataRow In bll.GetDocFavoriteDiagnosis(Value(context, "DoCode"), "", "").Rows
             items.Add(New Dictionary(Of String, Object) From {
                 {"code", Convert.ToString(row("ICD_CODE"))},
                 {"desc", Convert.ToString(row("ICD_DESC"))}})

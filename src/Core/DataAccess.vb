@@ -17,11 +17,7 @@ Namespace Cylaza.Mediware.CAS.Core
 
         ''' <summary>An open connection to the EMR database; the caller disposes it.</summary>
         Public Shared Function OpenConnection() As SqliteConnection
-            Dim setting As ConnectionStringSettings = ConfigurationManager.ConnectionStrings("EMR")
-            If setting Is Nothing OrElse String.IsNullOrEmpty(setting.ConnectionString) Then
-                Throw New ConfigurationErrorsException("The connection string 'EMR' is missing from the configuration.")
-            End If
-            Dim cn As New SqliteConnection(setting.ConnectionString)
+            Dim cn As New SqliteConnection(ConfigurationManager.ConnectionStrings("EMR").ConnectionString)
             cn.Open()
             Return cn
         End Function
