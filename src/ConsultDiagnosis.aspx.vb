@@ -1049,7 +1049,7 @@ Partial Class EMR_ConsultDiagnosis
                                 CType(rptItemSelection.Items(i).FindControl("cmbLevel"), HtmlSelect).Focus()
                                 Exit Function
                             End If
-                            listDischargeDiagnosis.Add(objDischargeDiagnosisDto)
+                            If CType(rptItemSelection.Items(i).FindControl("hdnRemoved"), HtmlInputHidden).Value <> "True" Then listDischargeDiagnosis.Add(objDischargeDiagnosisDto)
                         Next
                         objDischargeDiagnosisMastDto.DischargeDiagList = listDischargeDiagnosis
                         If listDischargeDiagnosis.Count > 0 Or hidDiagCount.Value > 0 Or txtOtherDiagnosis.Value <> "" Then
@@ -1144,6 +1144,7 @@ Partial Class EMR_ConsultDiagnosis
                     End If
                 End If
             End If
+            If Request("TabularOtherAdv") = "Y" Then UpdatePanel5.Update()
             hdIc = Nothing
             RunScript("$('#btSave').removeAttr('disabled');")
         Catch ex As Exception

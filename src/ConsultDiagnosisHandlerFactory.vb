@@ -26,9 +26,27 @@ Public Class EMR_ConsultDiagnosisHandlerFactory
         For Each child As Control In parent.Controls
             If TypeOf child Is Repeater Then
                 AddHandler CType(child, Repeater).ItemCreated, Sub(s, e) KeepOptions(e.Item)
+                child.SetRenderMethodDelegate(AddressOf RenderRows)
             Else
                 HookRepeaters(child)
             End If
+        Next
+    End Sub
+
+    ' Mono validates a checkbox whenever its state changes, also when nothing was posted for it, where
+    ' .NET validates only a posted value; a row that leaves a box unrendered (Verify outside the records
+    ' view, a removed row) would fail its next postback, so each repeater registers its rows' boxes.
+    Private Shared Sub RenderRows(ByVal writer As HtmlTextWriter, ByVal repeater As Control)
+        For Each row As Control In repeater.Controls
+            row.RenderControl(writer)
+            RegisterBoxes(row)
+        Next
+    End Sub
+
+    Private Shared Sub RegisterBoxes(ByVal parent As Control)
+        For Each child As Control In parent.Controls
+            If TypeOf child Is HtmlInputCheckBox Then child.Page.ClientScript.RegisterForEventValidation(child.UniqueID)
+            RegisterBoxes(child)
         Next
     End Sub
 

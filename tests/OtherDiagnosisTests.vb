@@ -30,6 +30,15 @@ Public Class OtherDiagnosisTests
     End Sub
 
     <Fact>
+    Public Sub SavingTwiceStoresEachOtherDiagnosisOnce()
+        Dim page As PageClient = OpenTable("P603")
+        page.PostBack(page.Name("imgAddOth"), "image", page.Footer("txtFooterOthDiagName", "Chronic back pain"))
+        page.AsyncPostBack("updPanel1", "btSave")
+        page.AsyncPostBack("updPanel1", "btSave")
+        Assert.Equal("Chronic back pain,Old complaint", _site.Sql("SELECT group_concat(DOC_DIAGNOSISNAME) FROM (SELECT DOC_DIAGNOSISNAME FROM OTHER_DIAGNOSIS WHERE PT_NO = 'P603' ORDER BY 1);"))
+    End Sub
+
+    <Fact>
     Public Sub AnEmptyOtherDiagnosisNameIsRefused()
         Dim page As PageClient = OpenTable("P601")
         Assert.Contains("Diagnosis name should be entered", page.PostBack(page.Name("imgAddOth"), "image"))

@@ -47,6 +47,29 @@ Public Class PageClient
         Return Read(_http.PostAsync(Url, New FormUrlEncodedContent(values)).Result)
     End Function
 
+    ''' <summary>Posts the form back from a button as the page's script does for an update panel (a partial
+    ''' postback), and takes in the panels and hidden fields that the answer updates.</summary>
+    Public Function AsyncPostBack(ByVal panel As String, ByVal button As String) As String
+        Dim values As New Dictionary(Of String, String)(Fields)
+        values("ScriptManager1") = panel & "|" & button
+        values("__ASYNCPOST") = "true"
+        values(button) = "Save"
+        Dim request As New HttpRequestMessage(HttpMethod.Post, Url) With {.Content = New FormUrlEncodedContent(values)}
+        request.Headers.Add("X-MicrosoftAjax", "Delta=true")
+        Html = _http.SendAsync(request).Result.Content.ReadAsStringAsync().Result
+        ' The answer is a run of "length|type|id|content|" entries.
+        Dim pos As Integer = 0
+        While pos < Html.Length
+            Dim parts As String() = Html.Substring(pos).Split({"|"c}, 4)
+            Dim content As String = parts(3).Substring(0, CInt(parts(0)))
+            If parts(1) = "error" Then Throw New Exception(content)
+            If parts(1) = "updatePanel" Then TakeFields(content)
+            If parts(1) = "hiddenField" Then Fields(parts(2)) = content
+            pos += parts(0).Length + parts(1).Length + parts(2).Length + content.Length + 4
+        End While
+        Return Html
+    End Function
+
     ''' <summary>The full name of the form field whose name ends with the given id, the first or the last one.</summary>
     Public Function Name(ByVal id As String, Optional ByVal last As Boolean = False) As String
         Dim names = Regex.Matches(Html, "name=""([^""]*\$" & Regex.Escape(id) & "|" & Regex.Escape(id) & ")""").Cast(Of Match)().Select(Function(m) m.Groups(1).Value).Distinct().ToList()
@@ -72,24 +95,28 @@ Public Class PageClient
         Html = response.Content.ReadAsStringAsync().Result
         If response.StatusCode <> HttpStatusCode.OK Then Throw New Exception(CInt(response.StatusCode) & " " & Html)
         Fields.Clear()
-        For Each m As Match In Regex.Matches(Html, "<input\b[^>]*>", RegexOptions.IgnoreCase)
+        TakeFields(Html)
+        Return Html
+    End Function
+
+    Private Sub TakeFields(ByVal markup As String)
+        For Each m As Match In Regex.Matches(markup, "<input\b[^>]*>", RegexOptions.IgnoreCase)
             Dim type As String = Attr(m.Value, "type").ToLower()
             Dim fieldName As String = Attr(m.Value, "name")
             If fieldName = "" OrElse type = "submit" OrElse type = "button" OrElse type = "image" Then Continue For
             If (type = "checkbox" OrElse type = "radio") AndAlso Not Regex.IsMatch(m.Value, "\bchecked\b") Then Continue For
             Fields(fieldName) = If(type = "checkbox" AndAlso Attr(m.Value, "value") = "", "on", Attr(m.Value, "value"))
         Next
-        For Each m As Match In Regex.Matches(Html, "<select\b([^>]*)>(.*?)</select>", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+        For Each m As Match In Regex.Matches(markup, "<select\b([^>]*)>(.*?)</select>", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
             Dim options = Regex.Matches(m.Groups(2).Value, "<option\b[^>]*>", RegexOptions.IgnoreCase).Cast(Of Match)().ToList()
             If options.Count = 0 Then Continue For
             Dim chosen = options.FirstOrDefault(Function(o) o.Value.Contains("selected"))
             Fields(Attr(m.Groups(1).Value, "name")) = Attr(If(chosen, options(0)).Value, "value")
         Next
-        For Each m As Match In Regex.Matches(Html, "<textarea\b([^>]*)>(.*?)</textarea>", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+        For Each m As Match In Regex.Matches(markup, "<textarea\b([^>]*)>(.*?)</textarea>", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
             Fields(Attr(m.Groups(1).Value, "name")) = HttpUtility.HtmlDecode(m.Groups(2).Value.TrimStart(ChrW(13), ChrW(10)))
         Next
-        Return Html
-    End Function
+    End Sub
 
     Private Shared Function Attr(ByVal tag As String, ByVal attribute As String) As String
         Dim m As Match = Regex.Match(tag, "\b" & attribute & "=""([^""]*)""", RegexOptions.IgnoreCase)

@@ -102,6 +102,29 @@ Public Class SaveTests
     End Sub
 
     <Fact>
+    Public Sub ADiagnosisVerifiedByMedicalRecordsDoesNotStopTheDoctorsSave()
+        Patient("P308", "I10", "2")
+        _site.Sql("INSERT INTO OP_VISIT (VS_SLNO, DO_CODE, PT_NO, VSD_VISITDATE) VALUES ('V308','D30','P308','2024-05-10');" &
+                  "INSERT INTO OP_DIAGNOSIS (OPN_KEY, VS_SLNO, PT_NO, DO_CODE, ICD_CODE, ODC_VERIFY) VALUES (1,'V308','P308','D30','I10','Y');")
+        Dim page As PageClient = Open("Cmodule=WE&Pt_No=P308&DoCode=D30&VisitNo=V308&VisitDate=10/05/2024")
+        page.PostBack(page.Name("imgAdd", True), "image", page.Footer("txtICD", "J45.9", "txtDiagnosis", "Asthma, unspecified", "txtIcdVersion", "10"))
+        Assert.Contains("ShowSuccess();NextPage();", page.PostBack("btSave"))
+        Assert.Equal("1", _site.Sql("SELECT count(*) FROM OP_DIAGNOSIS WHERE VS_SLNO = 'V308' AND ICD_CODE = 'J45.9';"))
+    End Sub
+
+    <Fact>
+    Public Sub ADiagnosisRemovedOnTheDischargeSummaryLeavesTheSummary()
+        Patient("P309", "J45.9", "2", "I10", "2")
+        _site.Sql("INSERT INTO IP_ADMISSION (IP_NO, PT_NO, IPD_ADMITDATE) VALUES ('IP309','P309','2024-05-01 14:30:00');")
+        Const query As String = "Cmodule=DS&Pt_No=P309&IPNo=IP309&DoCode=D30&Admitdate=01/05/2024&CvSlno=1&TRSLNo=0"
+        Open(query).PostBack("btSave")
+        Dim page As PageClient = Open(query)
+        page.PostBack(page.Name("imgDelete"), "image")
+        Assert.Contains("ShowSuccess();", page.PostBack("btSave"))
+        Assert.Equal("I10", _site.Sql("SELECT group_concat(ICD_CODE) FROM DISCHARGE_DIAGNOSIS WHERE IP_NO = 'IP309';"))
+    End Sub
+
+    <Fact>
     Public Sub TheVerifyColumnShowsOnlyWithTheUsersMenuRight()
         Patient("P307", "J45.9", "2")
         _site.Sql("INSERT INTO IP_ADMISSION (IP_NO, PT_NO, IPD_ADMITDATE) VALUES ('IP307','P307','2024-05-01 14:30:00');" &
