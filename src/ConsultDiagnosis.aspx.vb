@@ -747,7 +747,7 @@ Partial Class EMR_ConsultDiagnosis
                         End If
                     End If
                 End If
-                If rptItemSelection.Items.Count = 0 AndAlso (Request("TabularOtherAdv") = "Y" AndAlso rptOtherAdv.Items.Count = 0 OrElse txtOtherDiagnosis.Value = "") Then
+                If rptItemSelection.Items.Count = 0 AndAlso (Request("TabularOtherAdv") = "Y" AndAlso rptOtherAdv.Items.Count = 0 OrElse Request("TabularOtherAdv") <> "Y" AndAlso txtOtherDiagnosis.Value = "") Then
                     RunScript("ShowError('Warning','No Diagnosis Selected.');")
                     SaveDiagnosis = False
                     Exit Function
@@ -922,7 +922,7 @@ Partial Class EMR_ConsultDiagnosis
                             ObjOpConsult.MonthAge = dtGetPatAge.Rows(0)("PTN_MONTHAGE")
                             ObjOpConsult.YearAge = dtGetPatAge.Rows(0)("PTN_YEARAGE")
                         End If
-                        If objReturnSingle.Count > 0 Or hidDiagCount.Value > 0 Or txtOtherDiagnosis.Value <> "" Or (Request("TabularOtherAdv") = "Y" AndAlso rptOtherAdv.Items.Count = 0) Then
+                        If objReturnSingle.Count > 0 Or hidDiagCount.Value > 0 Or txtOtherDiagnosis.Value <> "" Or (Request("TabularOtherAdv") = "Y" AndAlso rptOtherAdv.Items.Count <> 0) Then
                             If Request("CallFrom") = "MRDDiagnosis" Then
                                 level1 = "W"
                             End If
@@ -965,7 +965,7 @@ Partial Class EMR_ConsultDiagnosis
                         objIPConsult.VisitDate = AdmitDate
                         objIPConsult.UserCode = Session("UserCode")
                         objIPConsult.IPOthrDiagnosis = txtOtherDiagnosis.Value
-                        If objReturnSingle.Count > 0 Or hidDiagCount.Value > 0 Or txtOtherDiagnosis.Value <> "" Or objReturnSingleAll.Count > 0 Or (Request("TabularOtherAdv") = "Y" AndAlso rptOtherAdv.Items.Count = 0) Then
+                        If objReturnSingle.Count > 0 Or hidDiagCount.Value > 0 Or txtOtherDiagnosis.Value <> "" Or objReturnSingleAll.Count > 0 Or (Request("TabularOtherAdv") = "Y" AndAlso rptOtherAdv.Items.Count <> 0) Then
                             If objIpDiagnosisBll.Save(objReturnSingle, objIPConsult, objReturnSingleAll) Then
                                 RunScript("ShowSuccess();")
                                 hdnChanged.Value = "0"
@@ -1584,7 +1584,8 @@ Partial Class EMR_ConsultDiagnosis
                 If Not String.IsNullOrEmpty(str) Then
 
                     chartrow1 = othAdvTable.NewRow()
-                    chartrow1("SlNo") = rowCnt + 1
+                    rowCnt = rowCnt + 1
+                    chartrow1("SlNo") = rowCnt
                     chartrow1("DOC_DIAGNOSISNAME") = str
                     chartrow1("DOC_CURCONSULT") = "Y"
                     chartrow1("IsRemoved") = "False"

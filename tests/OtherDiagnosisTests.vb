@@ -7,9 +7,9 @@ Public Class OtherDiagnosisTests
         _site = site
     End Sub
 
-    Private Function OpenTable(ByVal ptNo As String) As PageClient
+    Private Function OpenTable(ByVal ptNo As String, Optional ByVal withCodedDiagnosis As Boolean = True) As PageClient
         _site.Sql("INSERT INTO PATIENT (PT_NO, PTN_NAME, PTD_DOB) VALUES ('" & ptNo & "','Other Patient','1970-06-15');" &
-                  "INSERT INTO CONSULT_DIAGNOSIS (PT_NO, DO_CODE, ICD_CODE, CDC_ICDVERSION) VALUES ('" & ptNo & "','D60','I10','10');" &
+                  If(withCodedDiagnosis, "INSERT INTO CONSULT_DIAGNOSIS (PT_NO, DO_CODE, ICD_CODE, CDC_ICDVERSION) VALUES ('" & ptNo & "','D60','I10','10');", "") &
                   "INSERT INTO OTHER_DIAGNOSIS (PT_NO, DO_CODE, DOC_DIAGNOSISNAME, DOC_CURCONSULT) VALUES ('" & ptNo & "','D60','Old complaint','Y');")
         Dim page As PageClient = _site.NewClient()
         page.SignIn()
@@ -36,6 +36,14 @@ Public Class OtherDiagnosisTests
         page.AsyncPostBack("updPanel1", "btSave")
         page.AsyncPostBack("updPanel1", "btSave")
         Assert.Equal("Chronic back pain,Old complaint", _site.Sql("SELECT group_concat(DOC_DIAGNOSISNAME) FROM (SELECT DOC_DIAGNOSISNAME FROM OTHER_DIAGNOSIS WHERE PT_NO = 'P603' ORDER BY 1);"))
+    End Sub
+
+    <Fact>
+    Public Sub OtherDiagnosesAreSavedWithoutACodedDiagnosis()
+        Dim page As PageClient = OpenTable("P604", False)
+        page.PostBack(page.Name("imgAddOth"), "image", page.Footer("txtFooterOthDiagName", "Chronic back pain"))
+        Assert.Contains("ShowSuccess();NextPage();", page.PostBack("btSave"))
+        Assert.Equal("Chronic back pain,Old complaint", _site.Sql("SELECT group_concat(DOC_DIAGNOSISNAME) FROM (SELECT DOC_DIAGNOSISNAME FROM OTHER_DIAGNOSIS WHERE PT_NO = 'P604' ORDER BY 1);"))
     End Sub
 
     <Fact>
