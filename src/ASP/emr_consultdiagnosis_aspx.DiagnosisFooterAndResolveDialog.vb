@@ -37,7 +37,7 @@ Partial Public Class emr_consultdiagnosis_aspx
         Dim __ctrl4 As System.Web.UI.WebControls.ListItem
         Dim __parser As System.Web.UI.IParserAccessor
 
-        __parser = CType(__ctrl, System.Web.UI.IParserAccessor)
+        __parser = __ctrl
 
         __ctrl1 = Me.__BuildControl__control82()
         __parser.AddParsedSubObject(__ctrl1)
@@ -129,7 +129,7 @@ Partial Public Class emr_consultdiagnosis_aspx
 
 
         __ctrl.TemplateControl = Me
-        __ctrl.ApplyStyleSheetSkin(CType(Me, System.Web.UI.Page))
+        __ctrl.ApplyStyleSheetSkin(Me)
         __ctrl.ImageUrl = "../Img/OK.png"
         CType(__ctrl, System.Web.UI.IAttributeAccessor).SetAttribute("Style", "padding: 2px; margin-top: 3px")
         __ctrl.CommandName = "AddRow"
@@ -162,7 +162,7 @@ Partial Public Class emr_consultdiagnosis_aspx
         Dim __ctrl17 As System.Web.UI.WebControls.ImageButton
         Dim __parser As System.Web.UI.IParserAccessor
 
-        __parser = CType(__ctrl, System.Web.UI.IParserAccessor)
+        __parser = __ctrl
 
         __ctrl1 = Me.__BuildControl__control59()
         __parser.AddParsedSubObject(__ctrl1)
@@ -392,7 +392,7 @@ Partial Public Class emr_consultdiagnosis_aspx
         Dim __ctrl8 As System.Web.UI.HtmlControls.HtmlInputHidden
         Dim __parser As System.Web.UI.IParserAccessor
 
-        __parser = CType(__ctrl, System.Web.UI.IParserAccessor)
+        __parser = __ctrl
 
         __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                "))
         __ctrl1 = Me.__BuildControlhdnChanged()
@@ -441,7 +441,7 @@ Partial Public Class emr_consultdiagnosis_aspx
         Dim __ctrl1 As System.Web.UI.AsyncPostBackTrigger
 
         __ctrl1 = Me.__BuildControl__control93()
-        __ctrl.Add(CType((__ctrl1), System.Web.UI.UpdatePanelTrigger))
+        __ctrl.Add(__ctrl1)
 
     End Sub
 
@@ -582,7 +582,7 @@ Partial Public Class emr_consultdiagnosis_aspx
 
 
         Me.btnResolveclose = __ctrl
-        __ctrl.ApplyStyleSheetSkin(CType(Me, System.Web.UI.Page))
+        __ctrl.ApplyStyleSheetSkin(Me)
         __ctrl.ImageUrl = "../img/cross_close.png"
         __ctrl.ID = "btnResolveclose"
         __ctrl.ToolTip = "Close"
@@ -667,7 +667,7 @@ Partial Public Class emr_consultdiagnosis_aspx
         Dim __ctrl3 As System.Web.UI.WebControls.ListItem
         Dim __parser As System.Web.UI.IParserAccessor
 
-        __parser = CType(__ctrl, System.Web.UI.IParserAccessor)
+        __parser = __ctrl
 
         __ctrl1 = Me.__BuildControl__control95()
         __parser.AddParsedSubObject(__ctrl1)
@@ -716,7 +716,7 @@ Partial Public Class emr_consultdiagnosis_aspx
         Dim __ctrl4 As System.Web.UI.HtmlControls.HtmlInputText
         Dim __parser As System.Web.UI.IParserAccessor
 
-        __parser = CType(__ctrl, System.Web.UI.IParserAccessor)
+        __parser = __ctrl
 
         __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                            <div id=""divHeading"" class=""divHeadings"" style=""width: 96%"">" & vbCrLf & "                                Resolved Details" & vbCrLf & _
                     "                                "))
@@ -742,7 +742,7 @@ Partial Public Class emr_consultdiagnosis_aspx
         Dim __ctrl1 As System.Web.UI.HtmlControls.HtmlGenericControl
         Dim __parser As System.Web.UI.IParserAccessor
 
-        __parser = CType(__ctrl, System.Web.UI.IParserAccessor)
+        __parser = __ctrl
 
         __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                        "))
         __ctrl1 = Me.__BuildControldivResolve()

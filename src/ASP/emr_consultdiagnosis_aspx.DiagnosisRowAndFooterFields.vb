@@ -135,7 +135,7 @@ Partial Class emr_consultdiagnosis_aspx
 
         ' The theme skin is applied before the explicit properties below, so the ID, CSS class,
         ' image and tooltip set here override any skin values.
-        __ctrl.ApplyStyleSheetSkin(CType(Me, System.Web.UI.Page))
+        __ctrl.ApplyStyleSheetSkin(Me)
         __ctrl.ID = "imgDelete"
         CType(__ctrl, IAttributeAccessor).SetAttribute("Style", "padding: 0px;")
         __ctrl.CssClass = "NewButton MrdRights MRdel"

@@ -1,5 +1,4 @@
 Imports Microsoft.VisualBasic
-Imports System.Data.SqlClient
 Imports System.Globalization
 Imports System.Web.UI
 Imports System.Web.UI.HtmlControls
@@ -105,7 +104,7 @@ Partial Public Class emr_consultdiagnosis_aspx
         Dim item2, item3, item4 As ListItem
         ' Items are appended in parse order, so the options render as Active, Resolved, Inactive,
         ' Cancelled. With nothing else selected, the browser shows the first option, Active.
-        Dim parser As IParserAccessor = CType(ctrl, IParserAccessor)
+        Dim parser As IParserAccessor = ctrl
         parser.AddParsedSubObject(item1)
         item2 = Me.__BuildControl__control33()
         parser.AddParsedSubObject(item2)

@@ -386,10 +386,10 @@ Partial Public Class emr_consultdiagnosis_aspx
         Dim __ctrl3 As System.Web.UI.HtmlControls.HtmlInputHidden = __BuildControl__control106()
         __parser.AddParsedSubObject(__ctrl3)
         ' Closes the first cell of the row before the server-side cells that follow.
-        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                            </td>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                            "))
+        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                            </td>" & vbCrLf & "                                                            "))
         Dim __ctrl4 As System.Web.UI.HtmlControls.HtmlTableCell = __BuildControl__control107()
         __parser.AddParsedSubObject(__ctrl4)
-        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                            "))
+        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                            "))
         Dim __ctrl5 As System.Web.UI.HtmlControls.HtmlTableCell = __BuildControl__control112()
         __parser.AddParsedSubObject(__ctrl5)
         Dim __ctrl6 As System.Web.UI.DataBoundLiteralControl = __BuildControl__control117()
@@ -400,10 +400,10 @@ Partial Public Class emr_consultdiagnosis_aspx
         __parser.AddParsedSubObject(__ctrl8)
         Dim __ctrl9 As System.Web.UI.HtmlControls.HtmlInputHidden = __BuildControl__control120()
         __parser.AddParsedSubObject(__ctrl9)
-        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                                "))
+        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                                "))
         Dim __ctrl10 As System.Web.UI.HtmlControls.HtmlInputHidden = __BuildControl__control121()
         __parser.AddParsedSubObject(__ctrl10)
-        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                                "))
+        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                                "))
         Dim __ctrl11 As System.Web.UI.HtmlControls.HtmlInputHidden = __BuildControl__control122()
         __parser.AddParsedSubObject(__ctrl11)
         Dim __ctrl12 As System.Web.UI.DataBoundLiteralControl = __BuildControl__control123()
@@ -411,45 +411,45 @@ Partial Public Class emr_consultdiagnosis_aspx
         Dim __ctrl13 As System.Web.UI.HtmlControls.HtmlInputHidden = __BuildControl__control124()
         __parser.AddParsedSubObject(__ctrl13)
         ' Closes the cell of hidden fields and opens the rank cell.
-        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                            </td>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                            <td>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                                "))
+        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                            </td>" & vbCrLf & "                                                            <td>" & vbCrLf & "                                                                "))
         Dim __ctrl14 As System.Web.UI.HtmlControls.HtmlInputText = __BuildControl__control125()
         __parser.AddParsedSubObject(__ctrl14)
-        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                                "))
+        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                                "))
         Dim __ctrl15 As System.Web.UI.HtmlControls.HtmlInputHidden = __BuildControl__control126()
         __parser.AddParsedSubObject(__ctrl15)
         ' Closes the rank cell and opens the status cell, which holds the drop-down and every
         ' resolved-detail hidden field.
-        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                            </td>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                            <td>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                                "))
+        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                            </td>" & vbCrLf & "                                                            <td>" & vbCrLf & "                                                                "))
         Dim __ctrl16 As System.Web.UI.HtmlControls.HtmlSelect = __BuildControl__control127()
         __parser.AddParsedSubObject(__ctrl16)
-        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                                "))
+        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                                "))
         Dim __ctrl17 As System.Web.UI.HtmlControls.HtmlInputHidden = __BuildControl__control132()
         __parser.AddParsedSubObject(__ctrl17)
-        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                                "))
+        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                                "))
         Dim __ctrl18 As System.Web.UI.HtmlControls.HtmlInputHidden = __BuildControl__control133()
         __parser.AddParsedSubObject(__ctrl18)
-        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                                "))
+        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                                "))
         Dim __ctrl19 As System.Web.UI.HtmlControls.HtmlInputHidden = __BuildControl__control134()
         __parser.AddParsedSubObject(__ctrl19)
-        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                                "))
+        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                                "))
         Dim __ctrl20 As System.Web.UI.HtmlControls.HtmlInputHidden = __BuildControl__control135()
         __parser.AddParsedSubObject(__ctrl20)
-        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                                "))
+        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                                "))
         Dim __ctrl21 As System.Web.UI.HtmlControls.HtmlInputHidden = __BuildControl__control136()
         __parser.AddParsedSubObject(__ctrl21)
         ' Opens the centred cell that holds the current checkbox.
-        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                            </td>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                            <td style=""text-align: center;"">" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                                "))
+        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                            </td>" & vbCrLf & "                                                            <td style=""text-align: center;"">" & vbCrLf & "                                                                "))
         Dim __ctrl22 As System.Web.UI.HtmlControls.HtmlInputCheckBox = __BuildControl__control137()
         __parser.AddParsedSubObject(__ctrl22)
-        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                                "))
+        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                                "))
         Dim __ctrl23 As System.Web.UI.HtmlControls.HtmlInputHidden = __BuildControl__control138()
         __parser.AddParsedSubObject(__ctrl23)
         ' Opens the narrow last cell that holds the delete button.
-        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                            </td>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                            <td style=""width: 5%"">" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                                "))
+        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                            </td>" & vbCrLf & "                                                            <td style=""width: 5%"">" & vbCrLf & "                                                                "))
         Dim __ctrl24 As System.Web.UI.WebControls.ImageButton = __BuildControl__control139()
         __parser.AddParsedSubObject(__ctrl24)
         ' Closes the delete cell and ends the row with </tr>.
-        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                            </td>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                        </tr>" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                    "))
+        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                            </td>" & vbCrLf & "                                                        </tr>" & vbCrLf & "                                                    "))
     End Sub
 
     ''' <summary>
@@ -483,10 +483,10 @@ Partial Public Class emr_consultdiagnosis_aspx
         __ctrl.ID = "tdFootOthLevel"
 
         Dim __parser As System.Web.UI.IParserAccessor = __ctrl
-        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                                "))
+        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                                "))
         Dim __ctrl0 As System.Web.UI.HtmlControls.HtmlSelect = __BuildControl__control143()
         __parser.AddParsedSubObject(__ctrl0)
-        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                            "))
+        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                            "))
 
         Return __ctrl
     End Function
@@ -550,10 +550,10 @@ Partial Public Class emr_consultdiagnosis_aspx
         __ctrl.ID = "tdFootOthType"
 
         Dim __parser As System.Web.UI.IParserAccessor = __ctrl
-        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                                "))
+        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                                "))
         Dim __ctrl0 As System.Web.UI.HtmlControls.HtmlSelect = __BuildControl__control147()
         __parser.AddParsedSubObject(__ctrl0)
-        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl("" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "                                                            "))
+        __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                            "))
 
         Return __ctrl
     End Function

@@ -16,7 +16,7 @@ Partial Public Class emr_consultdiagnosis_aspx
         ctrl.ID = "DivTemp"
         CType(ctrl, IAttributeAccessor).SetAttribute("class", "LGShadow LGBorder")
         CType(ctrl, IAttributeAccessor).SetAttribute("style", "position: absolute; width: 40%; display: none;")
-        Dim parser As IParserAccessor = CType(ctrl, IParserAccessor)
+        Dim parser As IParserAccessor = ctrl
         parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                        <h4 style='margin-top: 8px;'>Template Selection</h4>" & vbCrLf & "                                    "))
         Return ctrl
     End Function
@@ -61,7 +61,7 @@ Partial Public Class emr_consultdiagnosis_aspx
         ctrl.ID = "thOthLevel"
         ctrl.Width = "7%"
         ctrl.Align = "left"
-        Dim parser As IParserAccessor = CType(ctrl, IParserAccessor)
+        Dim parser As IParserAccessor = ctrl
         parser.AddParsedSubObject(New LiteralControl("Level" & vbCrLf & "                                                                    "))
         Return ctrl
     End Function
@@ -73,7 +73,7 @@ Partial Public Class emr_consultdiagnosis_aspx
         ctrl.ID = "thOthType"
         ctrl.Width = "7%"
         ctrl.Align = "left"
-        Dim parser As IParserAccessor = CType(ctrl, IParserAccessor)
+        Dim parser As IParserAccessor = ctrl
         parser.AddParsedSubObject(New LiteralControl("Type" & vbCrLf & "                                                                    "))
         Return ctrl
     End Function
@@ -82,7 +82,7 @@ Partial Public Class emr_consultdiagnosis_aspx
     Private Sub __BuildControl__control99(ByVal container As Control)
         Dim levelCell As HtmlTableCell
         Dim typeCell As HtmlTableCell
-        Dim parser As IParserAccessor = CType(container, IParserAccessor)
+        Dim parser As IParserAccessor = container
         parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(53672, 642, True))
         levelCell = Me.__BuildControl__control100()
         parser.AddParsedSubObject(levelCell)
@@ -184,7 +184,7 @@ Partial Public Class emr_consultdiagnosis_aspx
         CType(ctrl, IAttributeAccessor).SetAttribute("style", "width: 98%")
         Dim firstItem As ListItem = Me.__BuildControl__control109()
         Dim secondItem As ListItem
-        Dim parser As IParserAccessor = CType(ctrl, IParserAccessor)
+        Dim parser As IParserAccessor = ctrl
         parser.AddParsedSubObject(firstItem)
         secondItem = Me.__BuildControl__control110()
         parser.AddParsedSubObject(secondItem)
@@ -214,7 +214,7 @@ Partial Public Class emr_consultdiagnosis_aspx
         ctrl.ID = "tdOthLevel"
         Dim levelSelect As HtmlSelect
         Dim levelHidden As HtmlInputHidden
-        Dim parser As IParserAccessor = CType(ctrl, IParserAccessor)
+        Dim parser As IParserAccessor = ctrl
         parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                                                " & vbCrLf & "                                                                "))
         levelSelect = Me.__BuildControl__control108()
         parser.AddParsedSubObject(levelSelect)
@@ -249,7 +249,7 @@ Partial Public Class emr_consultdiagnosis_aspx
         CType(ctrl, IAttributeAccessor).SetAttribute("style", "width: 98%")
         Dim firstItem As ListItem = Me.__BuildControl__control114()
         Dim secondItem As ListItem
-        Dim parser As IParserAccessor = CType(ctrl, IParserAccessor)
+        Dim parser As IParserAccessor = ctrl
         parser.AddParsedSubObject(firstItem)
         secondItem = Me.__BuildControl__control115()
         parser.AddParsedSubObject(secondItem)
@@ -279,7 +279,7 @@ Partial Public Class emr_consultdiagnosis_aspx
         ctrl.ID = "tdOthType"
         Dim typeSelect As HtmlSelect
         Dim typeHidden As HtmlInputHidden
-        Dim parser As IParserAccessor = CType(ctrl, IParserAccessor)
+        Dim parser As IParserAccessor = ctrl
         parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                                                                " & vbCrLf & "                                                                "))
         typeSelect = Me.__BuildControl__control113()
         parser.AddParsedSubObject(typeSelect)
