@@ -168,36 +168,36 @@ Partial Class emr_consultdiagnosis_aspx
     Private Sub __BuildControl__control16(ByVal __ctrl As System.Web.UI.Control)
 
         Dim __ctrl1 As System.Web.UI.DataBoundLiteralControl = Me.__BuildControl__control17()
-        Dim __ctrl2 As System.Web.UI.HtmlControls.HtmlInputCheckBox
-        Dim __ctrl3 As System.Web.UI.HtmlControls.HtmlInputHidden
-        Dim __ctrl4 As System.Web.UI.HtmlControls.HtmlInputHidden
-        Dim __ctrl5 As System.Web.UI.HtmlControls.HtmlInputHidden
-        Dim __ctrl6 As System.Web.UI.HtmlControls.HtmlInputHidden
-        Dim __ctrl7 As System.Web.UI.HtmlControls.HtmlInputHidden
-        Dim __ctrl8 As System.Web.UI.HtmlControls.HtmlInputHidden
-        Dim __ctrl9 As System.Web.UI.HtmlControls.HtmlInputHidden
-        Dim __ctrl10 As System.Web.UI.HtmlControls.HtmlInputHidden
+        Dim __ctrl2 As System.Web.UI.HtmlControls.HtmlImage
+        Dim __ctrl3 As System.Web.UI.DataBoundLiteralControl
+        Dim __ctrl4 As System.Web.UI.HtmlControls.HtmlTableCell
+        Dim __ctrl5 As System.Web.UI.HtmlControls.HtmlTableCell
+        Dim __ctrl6 As System.Web.UI.HtmlControls.HtmlInputCheckBox
+        Dim __ctrl7 As System.Web.UI.DataBoundLiteralControl
+        Dim __ctrl8 As System.Web.UI.HtmlControls.HtmlInputText
+        Dim __ctrl9 As System.Web.UI.HtmlControls.HtmlSelect
+        Dim __ctrl10 As System.Web.UI.HtmlControls.HtmlInputCheckBox
         Dim __ctrl11 As System.Web.UI.HtmlControls.HtmlInputHidden
         Dim __ctrl12 As System.Web.UI.HtmlControls.HtmlInputHidden
         Dim __ctrl13 As System.Web.UI.HtmlControls.HtmlInputHidden
         Dim __ctrl14 As System.Web.UI.HtmlControls.HtmlInputHidden
         Dim __ctrl15 As System.Web.UI.HtmlControls.HtmlInputHidden
         Dim __ctrl16 As System.Web.UI.HtmlControls.HtmlInputHidden
-        Dim __ctrl17 As System.Web.UI.HtmlControls.HtmlImage
+        Dim __ctrl17 As System.Web.UI.HtmlControls.HtmlInputHidden
         Dim __ctrl18 As System.Web.UI.HtmlControls.HtmlInputHidden
         Dim __ctrl19 As System.Web.UI.HtmlControls.HtmlInputHidden
         Dim __ctrl20 As System.Web.UI.HtmlControls.HtmlInputHidden
         Dim __ctrl21 As System.Web.UI.HtmlControls.HtmlInputHidden
         Dim __ctrl22 As System.Web.UI.HtmlControls.HtmlInputHidden
-        Dim __ctrl24 As System.Web.UI.DataBoundLiteralControl
+        Dim __ctrl23 As System.Web.UI.HtmlControls.HtmlInputHidden
+        Dim __ctrl24 As System.Web.UI.HtmlControls.HtmlInputHidden
         Dim __ctrl25 As System.Web.UI.HtmlControls.HtmlInputHidden
-        Dim __ctrl26 As System.Web.UI.WebControls.ImageButton
-        Dim __ctrl27 As System.Web.UI.HtmlControls.HtmlTableCell
-        Dim __ctrl28 As System.Web.UI.HtmlControls.HtmlTableCell
-        Dim __ctrl29 As System.Web.UI.HtmlControls.HtmlInputCheckBox
-        Dim __ctrl30 As System.Web.UI.DataBoundLiteralControl
-        Dim __ctrl31 As System.Web.UI.HtmlControls.HtmlInputText
-        Dim __ctrl32 As System.Web.UI.HtmlControls.HtmlSelect
+        Dim __ctrl26 As System.Web.UI.HtmlControls.HtmlInputHidden
+        Dim __ctrl27 As System.Web.UI.HtmlControls.HtmlInputHidden
+        Dim __ctrl28 As System.Web.UI.HtmlControls.HtmlInputHidden
+        Dim __ctrl29 As System.Web.UI.HtmlControls.HtmlInputHidden
+        Dim __ctrl30 As System.Web.UI.HtmlControls.HtmlInputHidden
+        Dim __ctrl31 As System.Web.UI.WebControls.ImageButton
         ' The order of AddParsedSubObject calls fixes each child's index in Controls, and
         ' __Render__control16 renders by those indexes. Indexes run 0 to 30: 5 is the checkbox
         ' from control28, 17 the hidden field from control44, 26 to 29 the four resolution hidden
@@ -205,66 +205,66 @@ Partial Class emr_consultdiagnosis_aspx
         ' every later index in the render method.
         Dim __parser1 As System.Web.UI.IParserAccessor = __ctrl
         __parser1.AddParsedSubObject(__ctrl1)
-        __ctrl17 = Me.__BuildControl__control18()
-        __parser1.AddParsedSubObject(__ctrl17)
-        __ctrl24 = Me.__BuildControl__control19()
-        __parser1.AddParsedSubObject(__ctrl24)
-        __ctrl27 = Me.__BuildControl__control20()
-        __parser1.AddParsedSubObject(__ctrl27)
-        __ctrl28 = Me.__BuildControl__control24()
-        __parser1.AddParsedSubObject(__ctrl28)
-        __ctrl29 = Me.__BuildControl__control28()
-        __parser1.AddParsedSubObject(__ctrl29)
-        __ctrl30 = Me.__BuildControl__control29()
-        __parser1.AddParsedSubObject(__ctrl30)
-        __ctrl31 = Me.__BuildControl__control30()
-        __parser1.AddParsedSubObject(__ctrl31)
-        __ctrl32 = Me.__BuildControl__control31()
-        __parser1.AddParsedSubObject(__ctrl32)
-        __ctrl2 = Me.__BuildControl__control36()
+        __ctrl2 = Me.__BuildControl__control18()
         __parser1.AddParsedSubObject(__ctrl2)
-        __ctrl3 = Me.__BuildControl__control37()
+        __ctrl3 = Me.__BuildControl__control19()
         __parser1.AddParsedSubObject(__ctrl3)
-        __ctrl4 = Me.__BuildControl__control38()
+        __ctrl4 = Me.__BuildControl__control20()
         __parser1.AddParsedSubObject(__ctrl4)
-        __ctrl5 = Me.__BuildControl__control39()
+        __ctrl5 = Me.__BuildControl__control24()
         __parser1.AddParsedSubObject(__ctrl5)
-        __ctrl6 = Me.__BuildControl__control40()
+        __ctrl6 = Me.__BuildControl__control28()
         __parser1.AddParsedSubObject(__ctrl6)
-        __ctrl7 = Me.__BuildControl__control41()
+        __ctrl7 = Me.__BuildControl__control29()
         __parser1.AddParsedSubObject(__ctrl7)
-        __ctrl8 = Me.__BuildControl__control42()
+        __ctrl8 = Me.__BuildControl__control30()
         __parser1.AddParsedSubObject(__ctrl8)
-        __ctrl9 = Me.__BuildControl__control43()
+        __ctrl9 = Me.__BuildControl__control31()
         __parser1.AddParsedSubObject(__ctrl9)
-        __ctrl10 = Me.__BuildControl__control44()
+        __ctrl10 = Me.__BuildControl__control36()
         __parser1.AddParsedSubObject(__ctrl10)
-        __ctrl11 = Me.__BuildControl__control45()
+        __ctrl11 = Me.__BuildControl__control37()
         __parser1.AddParsedSubObject(__ctrl11)
-        __ctrl12 = Me.__BuildControl__control46()
+        __ctrl12 = Me.__BuildControl__control38()
         __parser1.AddParsedSubObject(__ctrl12)
-        __ctrl13 = Me.__BuildControl__control47()
+        __ctrl13 = Me.__BuildControl__control39()
         __parser1.AddParsedSubObject(__ctrl13)
-        __ctrl14 = Me.__BuildControl__control48()
+        __ctrl14 = Me.__BuildControl__control40()
         __parser1.AddParsedSubObject(__ctrl14)
-        __ctrl15 = Me.__BuildControl__control49()
+        __ctrl15 = Me.__BuildControl__control41()
         __parser1.AddParsedSubObject(__ctrl15)
-        __ctrl16 = Me.__BuildControl__control50()
+        __ctrl16 = Me.__BuildControl__control42()
         __parser1.AddParsedSubObject(__ctrl16)
-        __ctrl18 = Me.__BuildControl__control51()
+        __ctrl17 = Me.__BuildControl__control43()
+        __parser1.AddParsedSubObject(__ctrl17)
+        __ctrl18 = Me.__BuildControl__control44()
         __parser1.AddParsedSubObject(__ctrl18)
-        __ctrl19 = Me.__BuildControl__control52()
+        __ctrl19 = Me.__BuildControl__control45()
         __parser1.AddParsedSubObject(__ctrl19)
-        __ctrl20 = Me.__BuildControl__control53()
+        __ctrl20 = Me.__BuildControl__control46()
         __parser1.AddParsedSubObject(__ctrl20)
-        __ctrl21 = Me.__BuildControl__control54()
+        __ctrl21 = Me.__BuildControl__control47()
         __parser1.AddParsedSubObject(__ctrl21)
-        __ctrl22 = Me.__BuildControl__control55()
+        __ctrl22 = Me.__BuildControl__control48()
         __parser1.AddParsedSubObject(__ctrl22)
-        __ctrl25 = Me.__BuildControl__control56()
+        __ctrl23 = Me.__BuildControl__control49()
+        __parser1.AddParsedSubObject(__ctrl23)
+        __ctrl24 = Me.__BuildControl__control50()
+        __parser1.AddParsedSubObject(__ctrl24)
+        __ctrl25 = Me.__BuildControl__control51()
         __parser1.AddParsedSubObject(__ctrl25)
-        __ctrl26 = Me.__BuildControl__control57()
+        __ctrl26 = Me.__BuildControl__control52()
         __parser1.AddParsedSubObject(__ctrl26)
+        __ctrl27 = Me.__BuildControl__control53()
+        __parser1.AddParsedSubObject(__ctrl27)
+        __ctrl28 = Me.__BuildControl__control54()
+        __parser1.AddParsedSubObject(__ctrl28)
+        __ctrl29 = Me.__BuildControl__control55()
+        __parser1.AddParsedSubObject(__ctrl29)
+        __ctrl30 = Me.__BuildControl__control56()
+        __parser1.AddParsedSubObject(__ctrl30)
+        __ctrl31 = Me.__BuildControl__control57()
+        __parser1.AddParsedSubObject(__ctrl31)
         ' Once this delegate is set, the item renders only through __Render__control16. A child
         ' added above but not rendered there stays in the tree, is data-bound and keeps view
         ' state, yet produces no markup.

@@ -373,68 +373,68 @@ Partial Public Class emr_consultdiagnosis_aspx
 
         Me.ConsultDiagnosis = __ctrl
         __ctrl.ID = "ConsultDiagnosis"
-        Dim __ctrl2 As Global.System.Web.UI.ScriptManager
-        __ctrl2 = Me.__BuildControlScriptManager1
+        Dim __ctrl1 As Global.System.Web.UI.ScriptManager
+        __ctrl1 = Me.__BuildControlScriptManager1
         Dim __parser As Global.System.Web.UI.IParserAccessor = __ctrl
 
+        __parser.AddParsedSubObject(__ctrl1)
+        Dim __ctrl2 As Global.System.Web.UI.UpdateProgress
+        __ctrl2 = Me.__BuildControlupdateProgress1
         __parser.AddParsedSubObject(__ctrl2)
-        Dim __ctrl17 As Global.System.Web.UI.UpdateProgress
-        __ctrl17 = Me.__BuildControlupdateProgress1
-        __parser.AddParsedSubObject(__ctrl17)
-        Dim __ctrl18 As Global.System.Web.UI.HtmlControls.HtmlInputCheckBox
-        __ctrl18 = Me.__BuildControlchkDispAll
-        __parser.AddParsedSubObject(__ctrl18)
-        Dim __ctrl19 As Global.System.Web.UI.UpdatePanel
-        __ctrl19 = Me.__BuildControlupdPanel1
-        __parser.AddParsedSubObject(__ctrl19)
-        Dim __ctrl21 As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-        __ctrl21 = Me.__BuildControlhdnverify
-        __parser.AddParsedSubObject(__ctrl21)
-        Dim __ctrl22 As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-        __ctrl22 = Me.__BuildControlhdnChangedRptr
-        __parser.AddParsedSubObject(__ctrl22)
-        Dim __ctrl23 As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-        __ctrl23 = Me.__BuildControlhdnOthRownum
-        __parser.AddParsedSubObject(__ctrl23)
-        Dim __ctrl24 As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-        __ctrl24 = Me.__BuildControlhdnOthInsertstatus
-        __parser.AddParsedSubObject(__ctrl24)
-        Dim __ctrl25 As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-        __ctrl25 = Me.__BuildControlhdnPreviousSelect
-        __parser.AddParsedSubObject(__ctrl25)
+        Dim __ctrl3 As Global.System.Web.UI.HtmlControls.HtmlInputCheckBox
+        __ctrl3 = Me.__BuildControlchkDispAll
+        __parser.AddParsedSubObject(__ctrl3)
+        Dim __ctrl4 As Global.System.Web.UI.UpdatePanel
+        __ctrl4 = Me.__BuildControlupdPanel1
+        __parser.AddParsedSubObject(__ctrl4)
         Dim __ctrl5 As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-        __ctrl5 = Me.__BuildControlhdnOthPreviousSelect
+        __ctrl5 = Me.__BuildControlhdnverify
         __parser.AddParsedSubObject(__ctrl5)
         Dim __ctrl6 As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-        __ctrl6 = Me.__BuildControlhdnPreviousSelectItem
+        __ctrl6 = Me.__BuildControlhdnChangedRptr
         __parser.AddParsedSubObject(__ctrl6)
         Dim __ctrl7 As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-        __ctrl7 = Me.__BuildControlhdnOthPreviousSelectItem
+        __ctrl7 = Me.__BuildControlhdnOthRownum
         __parser.AddParsedSubObject(__ctrl7)
-        Dim __ctrl8 As Global.System.Web.UI.UpdatePanel
-        __ctrl8 = Me.__BuildControlUpdatePanelResolve
+        Dim __ctrl8 As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+        __ctrl8 = Me.__BuildControlhdnOthInsertstatus
         __parser.AddParsedSubObject(__ctrl8)
-        Dim __ctrl9 As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-        __ctrl9 = Me.__BuildControlDivTemp
+        Dim __ctrl9 As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+        __ctrl9 = Me.__BuildControlhdnPreviousSelect
         __parser.AddParsedSubObject(__ctrl9)
-        Dim __ctrl10 As Global.System.Web.UI.HtmlControls.HtmlInputButton
-        __ctrl10 = Me.__BuildControlbtAddTemp
+        Dim __ctrl10 As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+        __ctrl10 = Me.__BuildControlhdnOthPreviousSelect
         __parser.AddParsedSubObject(__ctrl10)
-        Dim __ctrl11 As Global.System.Web.UI.HtmlControls.HtmlTextArea
-        __ctrl11 = Me.__BuildControltxtOtherDiagnosis
+        Dim __ctrl11 As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+        __ctrl11 = Me.__BuildControlhdnPreviousSelectItem
         __parser.AddParsedSubObject(__ctrl11)
         Dim __ctrl12 As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-        __ctrl12 = Me.__BuildControlhdnRptSrc
+        __ctrl12 = Me.__BuildControlhdnOthPreviousSelectItem
         __parser.AddParsedSubObject(__ctrl12)
         Dim __ctrl13 As Global.System.Web.UI.UpdatePanel
-        __ctrl13 = Me.__BuildControlUpdatePanel5
+        __ctrl13 = Me.__BuildControlUpdatePanelResolve
         __parser.AddParsedSubObject(__ctrl13)
-        Dim __ctrl14 As Global.System.Web.UI.WebControls.Button
-        __ctrl14 = Me.__BuildControlbtSave
+        Dim __ctrl14 As Global.System.Web.UI.HtmlControls.HtmlGenericControl
+        __ctrl14 = Me.__BuildControlDivTemp
         __parser.AddParsedSubObject(__ctrl14)
-        Dim __ctrl16 As Global.System.Web.UI.HtmlControls.HtmlInputButton
-        __ctrl16 = Me.__BuildControlbtnDSUser
+        Dim __ctrl15 As Global.System.Web.UI.HtmlControls.HtmlInputButton
+        __ctrl15 = Me.__BuildControlbtAddTemp
+        __parser.AddParsedSubObject(__ctrl15)
+        Dim __ctrl16 As Global.System.Web.UI.HtmlControls.HtmlTextArea
+        __ctrl16 = Me.__BuildControltxtOtherDiagnosis
         __parser.AddParsedSubObject(__ctrl16)
+        Dim __ctrl17 As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+        __ctrl17 = Me.__BuildControlhdnRptSrc
+        __parser.AddParsedSubObject(__ctrl17)
+        Dim __ctrl18 As Global.System.Web.UI.UpdatePanel
+        __ctrl18 = Me.__BuildControlUpdatePanel5
+        __parser.AddParsedSubObject(__ctrl18)
+        Dim __ctrl19 As Global.System.Web.UI.WebControls.Button
+        __ctrl19 = Me.__BuildControlbtSave
+        __parser.AddParsedSubObject(__ctrl19)
+        Dim __ctrl20 As Global.System.Web.UI.HtmlControls.HtmlInputButton
+        __ctrl20 = Me.__BuildControlbtnDSUser
+        __parser.AddParsedSubObject(__ctrl20)
         __ctrl.SetRenderMethodDelegate(New Global.System.Web.UI.RenderMethod(AddressOf Me.__RenderConsultDiagnosis))
         Return __ctrl
 
