@@ -92,9 +92,7 @@ Partial Class emr_consultdiagnosis_aspx
         Dim Container As System.Web.UI.WebControls.RepeaterItem
         Container = CType(target.BindingContainer, System.Web.UI.WebControls.RepeaterItem)
 
-        ' CurrentCulture decides how a date value is turned into text, so day and month order
-        ' follow the request's culture. Anything that parses this field back must use the same
-        ' culture.
+        ' RESOLVEDDATE arrives as dd/MM/yyyy text, the format in which Save parses it back.
         target.Value = Convert.ToString(Container.DataItem("RESOLVEDDATE"), System.Globalization.CultureInfo.CurrentCulture)
 
     End Sub
@@ -158,8 +156,8 @@ Partial Class emr_consultdiagnosis_aspx
         Dim Container As System.Web.UI.WebControls.RepeaterItem
         Container = CType(target.BindingContainer, System.Web.UI.WebControls.RepeaterItem)
 
-        ' The row's ICD code becomes the delete argument. Two rows with the same code send the
-        ' same argument, and only the RepeaterItem in the event tells them apart.
+        ' The row's ICD code becomes the delete argument. DeleteRow marks every row with that code
+        ' as removed; the list holds each code once.
         target.CommandArgument = Convert.ToString(Container.DataItem("ICD_CODE"), System.Globalization.CultureInfo.CurrentCulture)
 
     End Sub
@@ -443,8 +441,8 @@ Partial Class emr_consultdiagnosis_aspx
 
     ''' <summary>
     ''' A select with nothing explicitly chosen posts its first option, so a new footer entry
-    ''' defaults to Principal. Each option's value equals its text, and the stored value is the full
-    ''' word.
+    ''' defaults to Principal; once a principal diagnosis is listed, the page selects Secondary.
+    ''' The server stores the chosen option's position (1 Principal, 2 Secondary), not its word.
     ''' </summary>
     <System.Diagnostics.DebuggerNonUserCode()>
     Private Function __BuildControl__control63() As HtmlSelect

@@ -14,13 +14,11 @@ Partial Public Class emr_consultdiagnosis_aspx
         ' The control must sit inside a Repeater item template. Elsewhere BindingContainer is not
         ' a RepeaterItem and this CType throws InvalidCastException during DataBind.
         Container = CType(target.BindingContainer, RepeaterItem)
-        ' Indexes 0, 1 and 2 fill the bound segments of this literal in order: age, age unit, then
-        ' onset date. Reordering these calls puts the values in the wrong places in the row text.
+        ' Indexes 0, 1 and 2 fill the bound segments of this literal: age, age unit, then onset
+        ' date.
         target.SetDataBoundString(0, System.Convert.ToString(Container.DataItem("Atage"), CultureInfo.CurrentCulture))
         target.SetDataBoundString(1, System.Convert.ToString(Container.DataItem("AtAgeTypeDesc"), CultureInfo.CurrentCulture))
-        ' The date is formatted with the request thread's culture. The same date can render as
-        ' 03/04/2020 or 04/03/2020 depending on that culture, so any code that reads this text
-        ' back must parse it with the same culture.
+        ' The onset date arrives as dd/MM/yyyy text, so the culture leaves it as it is.
         target.SetDataBoundString(2, System.Convert.ToString(Container.DataItem("OnsetDate"), CultureInfo.CurrentCulture))
     End Sub
 
@@ -35,7 +33,7 @@ Partial Public Class emr_consultdiagnosis_aspx
         ctrl.Name = "txtRank"
         ' The ID is textRank, not txtRank, because the hidden field built in
         ' __BuildControl__control48 already uses txtRank in the same repeater item. Two equal IDs
-        ' in one RepeaterItem make ASP.NET throw when the controls are added.
+        ' in one RepeaterItem make ASP.NET throw when a control of the item is found by ID.
         ctrl.ID = "textRank"
         ' numOnly runs in the browser on each keypress. It limits typing only and does not change
         ' the value that is bound or posted.
@@ -103,7 +101,7 @@ Partial Public Class emr_consultdiagnosis_aspx
         Dim item1 As ListItem = Me.__BuildControl__control32()
         Dim item2, item3, item4 As ListItem
         ' Items are appended in parse order, so the options render as Active, Resolved, Inactive,
-        ' Cancelled. With nothing else selected, the browser shows the first option, Active.
+        ' Cancelled. rptItemSelection_ItemDataBound selects the row's status from txtStatus.
         Dim parser As IParserAccessor = ctrl
         parser.AddParsedSubObject(item1)
         item2 = Me.__BuildControl__control33()
@@ -291,7 +289,7 @@ Partial Public Class emr_consultdiagnosis_aspx
         Dim target As HtmlInputHidden = CType(sender, HtmlInputHidden)
         Container = CType(target.BindingContainer, RepeaterItem)
         ' Saved and Removed are written as their string form. DBNull becomes an empty string, so
-        ' client code sees "" rather than a false value for rows that lack these columns.
+        ' client code sees "" rather than a false value for rows that hold no value there.
         target.Value = System.Convert.ToString(Container.DataItem("Saved"), CultureInfo.CurrentCulture)
     End Sub
 
@@ -364,8 +362,8 @@ Partial Public Class emr_consultdiagnosis_aspx
         Dim Container As RepeaterItem
         Dim target As HtmlInputHidden = CType(sender, HtmlInputHidden)
         Container = CType(target.BindingContainer, RepeaterItem)
-        ' This hidden copy uses the same culture formatting as the visible onset text, so both
-        ' strings share one layout for a given request.
+        ' This hidden copy holds the same dd/MM/yyyy text as the visible onset text; Save parses
+        ' it with that format.
         target.Value = System.Convert.ToString(Container.DataItem("Onsetdate"), CultureInfo.CurrentCulture)
     End Sub
 

@@ -68,14 +68,13 @@ Partial Public Class emr_consultdiagnosis_aspx
         target = CType(sender, System.Web.UI.HtmlControls.HtmlInputHidden)
         Container = CType(target.BindingContainer, System.Web.UI.WebControls.RepeaterItem)
         ' This is bound to the same column as the visible rank box, so both hold the same text
-        ' after binding. Typing in the visible box never changes this hidden copy, which lets the
-        ' posted rank be compared with the one the row was bound with.
+        ' after binding. Typing in the visible box never changes this hidden copy.
         target.Value = Convert.ToString(Container.DataItem("DON_RANK"), System.Globalization.CultureInfo.CurrentCulture)
     End Sub
 
     ''' <summary>
-    ''' Status drop-down for one row. It has no binding handler, so nothing here selects the row's
-    ''' stored status. Unless other code sets it, the browser shows the first option, Active.
+    ''' Status drop-down for one row. It has no binding handler; rptOtherAdv_ItemDataBound selects
+    ''' the row's stored status from hidOthStatus.
     ''' </summary>
     <System.Diagnostics.DebuggerNonUserCode()> _
     Private Function __BuildControl__control127() As System.Web.UI.HtmlControls.HtmlSelect
@@ -253,9 +252,8 @@ Partial Public Class emr_consultdiagnosis_aspx
         Dim target As System.Web.UI.HtmlControls.HtmlInputHidden
         target = CType(sender, System.Web.UI.HtmlControls.HtmlInputHidden)
         Container = CType(target.BindingContainer, System.Web.UI.WebControls.RepeaterItem)
-        ' The date text follows the server's current culture, so the same value renders
-        ' differently under different cultures. Any code that parses it back must use the same
-        ' culture. DBNull gives an empty string.
+        ' DOD_RESOLVEDDATE arrives as dd/MM/yyyy text, the format in which Save parses it back.
+        ' DBNull gives an empty string.
         target.Value = Convert.ToString(Container.DataItem("DOD_RESOLVEDDATE"), System.Globalization.CultureInfo.CurrentCulture)
     End Sub
 
@@ -363,8 +361,9 @@ Partial Public Class emr_consultdiagnosis_aspx
         Dim target As System.Web.UI.WebControls.ImageButton
         target = CType(sender, System.Web.UI.WebControls.ImageButton)
         Container = CType(target.BindingContainer, System.Web.UI.WebControls.RepeaterItem)
-        ' DO_SLNO picks the row to delete. It travels as a string in CommandArgument, so the
-        ' handler must convert it back, and an empty string arrives when the column is DBNull.
+        ' DO_SLNO picks the row to delete. It travels as a string in CommandArgument, which the
+        ' handler compares with each row's hidOthItemSlno; an empty string arrives when the column
+        ' is DBNull.
         target.CommandArgument = Convert.ToString(Container.DataItem("DO_SLNO"), System.Globalization.CultureInfo.CurrentCulture)
     End Sub
 
@@ -410,7 +409,7 @@ Partial Public Class emr_consultdiagnosis_aspx
         __parser.AddParsedSubObject(__ctrl12)
         Dim __ctrl13 As System.Web.UI.HtmlControls.HtmlInputHidden = __BuildControl__control124()
         __parser.AddParsedSubObject(__ctrl13)
-        ' Closes the cell of hidden fields and opens the rank cell.
+        ' Closes the onset-date cell and opens the rank cell.
         __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf & "                                                            </td>" & vbCrLf & "                                                            <td>" & vbCrLf & "                                                                "))
         Dim __ctrl14 As System.Web.UI.HtmlControls.HtmlInputText = __BuildControl__control125()
         __parser.AddParsedSubObject(__ctrl14)
@@ -492,8 +491,8 @@ Partial Public Class emr_consultdiagnosis_aspx
     End Function
 
     ''' <summary>
-    ''' Level choice for a new diagnosis. Each Value equals its Text, so the posted value is the
-    ''' word itself, Principal or Secondary.
+    ''' Level choice for a new diagnosis. Each Value equals its Text, Principal or Secondary; the
+    ''' server stores the chosen option's position, 1 or 2.
     ''' </summary>
     <System.Diagnostics.DebuggerNonUserCode()> _
     Private Function __BuildControl__control143() As System.Web.UI.HtmlControls.HtmlSelect
@@ -559,7 +558,8 @@ Partial Public Class emr_consultdiagnosis_aspx
     End Function
 
     ''' <summary>
-    ''' Type choice for a new diagnosis. The posted value is the word itself, Provisional or Final.
+    ''' Type choice for a new diagnosis. Each Value equals its Text, Provisional or Final; the
+    ''' server stores the chosen option's position, 1 or 2.
     ''' </summary>
     <System.Diagnostics.DebuggerNonUserCode()> _
     Private Function __BuildControl__control147() As System.Web.UI.HtmlControls.HtmlSelect
