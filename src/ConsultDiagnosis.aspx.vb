@@ -285,7 +285,6 @@ Partial Class EMR_ConsultDiagnosis
 
             Select Case e.CommandName
                 Case "AddRow" ' Add a row to the repeater and bind it
-                    Dim RepSuitedRole As Repeater = rptItemSelection
                     Chartdt.Columns.Add("SlNo")
                     Chartdt.Columns.Add("CD_SLNO")
                     Chartdt.Columns.Add("ICD_DESC")
@@ -315,12 +314,12 @@ Partial Class EMR_ConsultDiagnosis
                         chartrow1 = Chartdt.NewRow()
                         rowCnt = rowCnt + 1
                         chartrow1("SlNo") = rowCnt
-                        chartrow1("CD_SLNO") = CType(RepSuitedRole.Items(i).FindControl("hdnCdSlno"), HtmlInputHidden).Value
-                        chartrow1("ICD_DESC") = CType(RepSuitedRole.Items(i).FindControl("txtDiagnosis"), HtmlInputHidden).Value
-                        chartrow1("ICD_CODE") = CType(RepSuitedRole.Items(i).FindControl("txtICD"), HtmlInputHidden).Value
+                        chartrow1("CD_SLNO") = CType(rptItemSelection.Items(i).FindControl("hdnCdSlno"), HtmlInputHidden).Value
+                        chartrow1("ICD_DESC") = CType(rptItemSelection.Items(i).FindControl("txtDiagnosis"), HtmlInputHidden).Value
+                        chartrow1("ICD_CODE") = CType(rptItemSelection.Items(i).FindControl("txtICD"), HtmlInputHidden).Value
                         If IsShowDiagTypeLevel() Then
-                            chartrow1("ICD_LEVEL") = CType(RepSuitedRole.Items(i).FindControl("cmbLevel"), HtmlSelect).Value
-                            chartrow1("ICD_TYPE") = CType(RepSuitedRole.Items(i).FindControl("cmbType"), HtmlSelect).Value
+                            chartrow1("ICD_LEVEL") = CType(rptItemSelection.Items(i).FindControl("cmbLevel"), HtmlSelect).Value
+                            chartrow1("ICD_TYPE") = CType(rptItemSelection.Items(i).FindControl("cmbType"), HtmlSelect).Value
                         Else
                             chartrow1("ICD_LEVEL") = 2
                             chartrow1("ICD_TYPE") = 1
@@ -330,36 +329,36 @@ Partial Class EMR_ConsultDiagnosis
                         End If
                         If radioCnt > 1 Then
                             RunScript("ShowError('Warning','You can choose only one diagnosis as Principal');")
-                            CType(RepSuitedRole.Items(i).FindControl("cmbLevel"), HtmlSelect).Focus()
+                            CType(rptItemSelection.Items(i).FindControl("cmbLevel"), HtmlSelect).Focus()
                             Exit Sub
                         End If
-                        chartrow1("ICD_VERSION") = CType(RepSuitedRole.Items(i).FindControl("txtIcdVersion"), HtmlInputHidden).Value
-                        chartrow1("IcdExcluded") = CType(RepSuitedRole.Items(i).FindControl("hdnICDExcluded"), HtmlInputHidden).Value
-                        chartrow1("Atage") = CType(RepSuitedRole.Items(i).FindControl("txtAtage"), HtmlInputHidden).Value
-                        If Not String.IsNullOrEmpty(CType(RepSuitedRole.Items(i).FindControl("txtAtage"), HtmlInputHidden).Value) Then
-                            chartrow1("Atagetype") = CType(RepSuitedRole.Items(i).FindControl("txtAtageType"), HtmlInputHidden).Value
-                            chartrow1("AtAgeTypeDesc") = CType(RepSuitedRole.Items(i).FindControl("txtAtageTypeDesc"), HtmlInputHidden).Value
+                        chartrow1("ICD_VERSION") = CType(rptItemSelection.Items(i).FindControl("txtIcdVersion"), HtmlInputHidden).Value
+                        chartrow1("IcdExcluded") = CType(rptItemSelection.Items(i).FindControl("hdnICDExcluded"), HtmlInputHidden).Value
+                        chartrow1("Atage") = CType(rptItemSelection.Items(i).FindControl("txtAtage"), HtmlInputHidden).Value
+                        If Not String.IsNullOrEmpty(CType(rptItemSelection.Items(i).FindControl("txtAtage"), HtmlInputHidden).Value) Then
+                            chartrow1("Atagetype") = CType(rptItemSelection.Items(i).FindControl("txtAtageType"), HtmlInputHidden).Value
+                            chartrow1("AtAgeTypeDesc") = CType(rptItemSelection.Items(i).FindControl("txtAtageTypeDesc"), HtmlInputHidden).Value
                         End If
-                        chartrow1("Onsetdate") = CType(RepSuitedRole.Items(i).FindControl("txtOnsetdate"), HtmlInputHidden).Value
-                        chartrow1("Rank") = CType(RepSuitedRole.Items(i).FindControl("textRank"), HtmlInputText).Value
-                        chartrow1("Status") = CType(RepSuitedRole.Items(i).FindControl("cmbStatus"), HtmlSelect).Value
-                        chartrow1("RESOLVEDDATE") = CType(RepSuitedRole.Items(i).FindControl("hdnResolvedDate"), HtmlInputHidden).Value
-                        chartrow1("RESOLVEDATAGE") = Val(CType(RepSuitedRole.Items(i).FindControl("hdnResolvedAtAge"), HtmlInputHidden).Value)
-                        chartrow1("RESOLVEDATAGETYPE") = CType(RepSuitedRole.Items(i).FindControl("hdnResolvedAtAgeType"), HtmlInputHidden).Value
+                        chartrow1("Onsetdate") = CType(rptItemSelection.Items(i).FindControl("txtOnsetdate"), HtmlInputHidden).Value
+                        chartrow1("Rank") = CType(rptItemSelection.Items(i).FindControl("textRank"), HtmlInputText).Value
+                        chartrow1("Status") = CType(rptItemSelection.Items(i).FindControl("cmbStatus"), HtmlSelect).Value
+                        chartrow1("RESOLVEDDATE") = CType(rptItemSelection.Items(i).FindControl("hdnResolvedDate"), HtmlInputHidden).Value
+                        chartrow1("RESOLVEDATAGE") = Val(CType(rptItemSelection.Items(i).FindControl("hdnResolvedAtAge"), HtmlInputHidden).Value)
+                        chartrow1("RESOLVEDATAGETYPE") = CType(rptItemSelection.Items(i).FindControl("hdnResolvedAtAgeType"), HtmlInputHidden).Value
                         chartrow1("RESOLVEDDOCODE") = Request("DoCode")
-                        If CType(RepSuitedRole.Items(i).FindControl("chkCurrent"), HtmlInputCheckBox).Checked Then
+                        If CType(rptItemSelection.Items(i).FindControl("chkCurrent"), HtmlInputCheckBox).Checked Then
                             chartrow1("CURCONSULT") = "Y"
                         Else
                             chartrow1("CURCONSULT") = "N"
                         End If
-                        Dim Img As HtmlImage = CType(RepSuitedRole.Items(i).FindControl("imgFav"), HtmlImage)
+                        Dim Img As HtmlImage = CType(rptItemSelection.Items(i).FindControl("imgFav"), HtmlImage)
                         If Not IsNothing(Img.Attributes("data-fav")) AndAlso Img.Attributes("data-fav").Trim = "1" Then
                             chartrow1("Favourite") = "Y"
                         Else
                             chartrow1("Favourite") = "N"
                         End If
                         If Request("Cmodule") = "WE" Or Request("Cmodule") = "DS" Or Request("CallFrom") = "MRDDiagnosis" Then
-                            If CType(RepSuitedRole.Items(i).FindControl("Chkverify"), HtmlInputCheckBox).Checked = True Then
+                            If CType(rptItemSelection.Items(i).FindControl("Chkverify"), HtmlInputCheckBox).Checked = True Then
                                 chartrow1("OPC_VERIFY") = "Y"
                             Else
                                 chartrow1("OPC_VERIFY") = "N"
@@ -367,14 +366,13 @@ Partial Class EMR_ConsultDiagnosis
                             End If
                         End If
                         If Request("Cmodule") = "WI" Then
-                            chartrow1("DGCAT_CODE") = CType(RepSuitedRole.Items(i).FindControl("TxtCatCode"), HtmlInputHidden).Value
+                            chartrow1("DGCAT_CODE") = CType(rptItemSelection.Items(i).FindControl("TxtCatCode"), HtmlInputHidden).Value
                             chartrow1("OPC_VERIFY") = "N"
                         End If
-                        chartrow1("Removed") = CType(RepSuitedRole.Items(i).FindControl("hdnRemoved"), HtmlInputHidden).Value
-                        chartrow1("Saved") = CType(RepSuitedRole.Items(i).FindControl("hidSaved"), HtmlInputHidden).Value
+                        chartrow1("Removed") = CType(rptItemSelection.Items(i).FindControl("hdnRemoved"), HtmlInputHidden).Value
+                        chartrow1("Saved") = CType(rptItemSelection.Items(i).FindControl("hidSaved"), HtmlInputHidden).Value
                         Chartdt.Rows.Add(chartrow1)
                     Next
-                    RepSuitedRole = Nothing
                     Dim footH As Control = rptItemSelection.Controls(rptItemSelection.Controls.Count - 1).Controls(0)
                     'Show validation incase if the ICD code selected is an excluded one
                     If objDiagnosisBll.CheckIfExcludedICD(CType(footH.FindControl("txtICD"), HtmlInputText).Value, Request("pt_no"), Request("VisitNo"), Request("DoCode"), "OP") Then
@@ -504,7 +502,6 @@ Partial Class EMR_ConsultDiagnosis
                     ViewState("Added") = "Y"
                     hidDiagCount.Value = rptItemSelection.Items.Count()
                 Case "DeleteRow" ' Delete a row from the repeater and bind it
-                    Dim RepSuitedRole As Repeater = rptItemSelection
                     Chartdt.Columns.Add("SlNo")
                     Chartdt.Columns.Add("CD_SLNO")
                     Chartdt.Columns.Add("ICD_DESC")
@@ -533,65 +530,64 @@ Partial Class EMR_ConsultDiagnosis
                     For k = 0 To rptItemSelection.Items.Count - 1
                         chartrow1 = Chartdt.NewRow()
                         rowCnt = rowCnt + 1
-                        chartrow1("Saved") = CType(RepSuitedRole.Items(k).FindControl("hidSaved"), HtmlInputHidden).Value
+                        chartrow1("Saved") = CType(rptItemSelection.Items(k).FindControl("hidSaved"), HtmlInputHidden).Value
                         chartrow1("SlNo") = rowCnt
-                        chartrow1("CD_SLNO") = CType(RepSuitedRole.Items(k).FindControl("hdnCdSlno"), HtmlInputHidden).Value
-                        chartrow1("ICD_DESC") = CType(RepSuitedRole.Items(k).FindControl("txtDiagnosis"), HtmlInputHidden).Value
-                        chartrow1("ICD_CODE") = CType(RepSuitedRole.Items(k).FindControl("txtICD"), HtmlInputHidden).Value
+                        chartrow1("CD_SLNO") = CType(rptItemSelection.Items(k).FindControl("hdnCdSlno"), HtmlInputHidden).Value
+                        chartrow1("ICD_DESC") = CType(rptItemSelection.Items(k).FindControl("txtDiagnosis"), HtmlInputHidden).Value
+                        chartrow1("ICD_CODE") = CType(rptItemSelection.Items(k).FindControl("txtICD"), HtmlInputHidden).Value
                         If IsShowDiagTypeLevel() Then
-                            chartrow1("ICD_LEVEL") = CType(RepSuitedRole.Items(k).FindControl("txtLevel"), HtmlInputHidden).Value
+                            chartrow1("ICD_LEVEL") = CType(rptItemSelection.Items(k).FindControl("txtLevel"), HtmlInputHidden).Value
                             If chartrow1("ICD_LEVEL") = 1 Then
                                 radioCnt = radioCnt + 1
                             End If
-                            chartrow1("ICD_TYPE") = CType(RepSuitedRole.Items(k).FindControl("txtType"), HtmlInputHidden).Value
+                            chartrow1("ICD_TYPE") = CType(rptItemSelection.Items(k).FindControl("txtType"), HtmlInputHidden).Value
                         Else
                             chartrow1("ICD_LEVEL") = 2
                             chartrow1("ICD_TYPE") = 1
                         End If
-                        chartrow1("ICD_VERSION") = CType(RepSuitedRole.Items(k).FindControl("txtIcdVersion"), HtmlInputHidden).Value
-                        chartrow1("Atage") = CType(RepSuitedRole.Items(k).FindControl("txtAtage"), HtmlInputHidden).Value
-                        If Not String.IsNullOrEmpty(CType(RepSuitedRole.Items(k).FindControl("txtAtage"), HtmlInputHidden).Value) Then
-                            chartrow1("Atagetype") = CType(RepSuitedRole.Items(k).FindControl("txtAtageType"), HtmlInputHidden).Value
-                            chartrow1("AtAgeTypeDesc") = CType(RepSuitedRole.Items(k).FindControl("txtAtageTypeDesc"), HtmlInputHidden).Value
+                        chartrow1("ICD_VERSION") = CType(rptItemSelection.Items(k).FindControl("txtIcdVersion"), HtmlInputHidden).Value
+                        chartrow1("Atage") = CType(rptItemSelection.Items(k).FindControl("txtAtage"), HtmlInputHidden).Value
+                        If Not String.IsNullOrEmpty(CType(rptItemSelection.Items(k).FindControl("txtAtage"), HtmlInputHidden).Value) Then
+                            chartrow1("Atagetype") = CType(rptItemSelection.Items(k).FindControl("txtAtageType"), HtmlInputHidden).Value
+                            chartrow1("AtAgeTypeDesc") = CType(rptItemSelection.Items(k).FindControl("txtAtageTypeDesc"), HtmlInputHidden).Value
                         End If
-                        chartrow1("Onsetdate") = CType(RepSuitedRole.Items(k).FindControl("txtOnsetdate"), HtmlInputHidden).Value
-                        chartrow1("Rank") = CType(RepSuitedRole.Items(k).FindControl("textRank"), HtmlInputText).Value
-                        chartrow1("Status") = CType(RepSuitedRole.Items(k).FindControl("txtStatus"), HtmlInputHidden).Value
-                        chartrow1("RESOLVEDDATE") = CType(RepSuitedRole.Items(k).FindControl("hdnResolvedDate"), HtmlInputHidden).Value
-                        chartrow1("RESOLVEDATAGE") = Val(CType(RepSuitedRole.Items(k).FindControl("hdnResolvedAtAge"), HtmlInputHidden).Value)
-                        chartrow1("RESOLVEDATAGETYPE") = CType(RepSuitedRole.Items(k).FindControl("hdnResolvedAtAgeType"), HtmlInputHidden).Value
+                        chartrow1("Onsetdate") = CType(rptItemSelection.Items(k).FindControl("txtOnsetdate"), HtmlInputHidden).Value
+                        chartrow1("Rank") = CType(rptItemSelection.Items(k).FindControl("textRank"), HtmlInputText).Value
+                        chartrow1("Status") = CType(rptItemSelection.Items(k).FindControl("txtStatus"), HtmlInputHidden).Value
+                        chartrow1("RESOLVEDDATE") = CType(rptItemSelection.Items(k).FindControl("hdnResolvedDate"), HtmlInputHidden).Value
+                        chartrow1("RESOLVEDATAGE") = Val(CType(rptItemSelection.Items(k).FindControl("hdnResolvedAtAge"), HtmlInputHidden).Value)
+                        chartrow1("RESOLVEDATAGETYPE") = CType(rptItemSelection.Items(k).FindControl("hdnResolvedAtAgeType"), HtmlInputHidden).Value
                         chartrow1("RESOLVEDDOCODE") = Request("DoCode")
-                        If CType(RepSuitedRole.Items(k).FindControl("chkCurrent"), HtmlInputCheckBox).Checked Then
+                        If CType(rptItemSelection.Items(k).FindControl("chkCurrent"), HtmlInputCheckBox).Checked Then
                             chartrow1("CURCONSULT") = "Y"
                         Else
                             chartrow1("CURCONSULT") = "N"
                         End If
-                        Dim imgO As HtmlImage = CType(RepSuitedRole.Items(k).FindControl("imgFav"), HtmlImage)
+                        Dim imgO As HtmlImage = CType(rptItemSelection.Items(k).FindControl("imgFav"), HtmlImage)
                         If Not IsNothing(imgO.Attributes("data-fav")) AndAlso imgO.Attributes("data-fav").Trim = "1" Then
                             chartrow1("Favourite") = "Y"
                         Else
                             chartrow1("Favourite") = "N"
                         End If
-                        chartrow1("IcdExcluded") = CType(RepSuitedRole.Items(k).FindControl("hdnICDExcluded"), HtmlInputHidden).Value
+                        chartrow1("IcdExcluded") = CType(rptItemSelection.Items(k).FindControl("hdnICDExcluded"), HtmlInputHidden).Value
                         If Request("Cmodule") = "WE" Or Request("Cmodule") = "DS" Or Request("CallFrom") = "MRDDiagnosis" Then
-                            If CType(RepSuitedRole.Items(k).FindControl("Chkverify"), HtmlInputCheckBox).Checked = True Then
+                            If CType(rptItemSelection.Items(k).FindControl("Chkverify"), HtmlInputCheckBox).Checked = True Then
                                 chartrow1("OPC_VERIFY") = "Y"
                             Else
                                 chartrow1("OPC_VERIFY") = "N"
                             End If
                         End If
                         If Request("Cmodule") = "WI" Then
-                            chartrow1("DGCAT_CODE") = CType(RepSuitedRole.Items(k).FindControl("TxtCatCode"), HtmlInputHidden).Value
+                            chartrow1("DGCAT_CODE") = CType(rptItemSelection.Items(k).FindControl("TxtCatCode"), HtmlInputHidden).Value
                             chartrow1("OPC_VERIFY") = "N"
                         End If
-                        If e.CommandArgument = CType(RepSuitedRole.Items(k).FindControl("txtICD"), HtmlInputHidden).Value Then
+                        If e.CommandArgument = CType(rptItemSelection.Items(k).FindControl("txtICD"), HtmlInputHidden).Value Then
                             chartrow1("Removed") = "True"
                         Else
-                            chartrow1("Removed") = CType(RepSuitedRole.Items(k).FindControl("hdnRemoved"), HtmlInputHidden).Value
+                            chartrow1("Removed") = CType(rptItemSelection.Items(k).FindControl("hdnRemoved"), HtmlInputHidden).Value
                         End If
                         Chartdt.Rows.Add(chartrow1)
                     Next
-                    RepSuitedRole = Nothing
                     Chartdt.AcceptChanges()
                     rptItemSelection.DataSource = Chartdt
                     rptItemSelection.DataBind()
@@ -696,7 +692,7 @@ Partial Class EMR_ConsultDiagnosis
     End Function
 
     Private Function SaveDiagnosis() As Boolean
-        Dim IPTableAge As DateTime
+        Dim IPAdmitDate As DateTime
         Dim AdmitDate As DateTime
         Dim OnsetDate As DateTime
         Dim ReSolveDate As DateTime
@@ -725,7 +721,7 @@ Partial Class EMR_ConsultDiagnosis
                 Dim objIpDiagnosisBll As New IpDiagnosisBLL
                 Dim objIPConsult As New IPConsultDto
                 Dim objIPConsultBll As New IPConsultBLL
-                Dim verifydate As DateTime
+                Dim DischargeDate As DateTime
                 If Request("Cmodule") = "WI" Then
                     Dim status = objIpDischargeBll.CheckDischarge(Request("IPNo"))
                     If status <> "" Then
@@ -989,18 +985,17 @@ Partial Class EMR_ConsultDiagnosis
                     If Request("Cmodule") = "DS" Or Request("CallFrom") = "MRDDiagnosis" Then
                         dtIPStatus = objDischargeDiagnosisBll.GetIPadmissDischarge(Request("IPNo"))
                         If dtIPStatus.Rows.Count > 0 Then
-                            objGenFun.ConvertToDate(dtIPStatus.Rows(0)("Admitdate"), IPTableAge, "dd/MM/yyyy hh:mm:ss tt")
-                            verifydate = dtIPStatus.Rows(0)("Ipd_disc")
+                            objGenFun.ConvertToDate(dtIPStatus.Rows(0)("Admitdate"), IPAdmitDate, "dd/MM/yyyy hh:mm:ss tt")
+                            DischargeDate = dtIPStatus.Rows(0)("Ipd_disc")
                             With objDischargeDiagnosisMastDto
                                 .DO_CODE = Request("DoCode")
-                                .IPD_date = IPTableAge
-                                IPTableAge = DateTime.Now
+                                .IPD_date = IPAdmitDate
                                 .IPNO = Request("IPNo")
                                 .OtherDiagnosis = txtOtherDiagnosis.Value
                                 .PT_NO = Request("Pt_No")
                                 .US_CODE = Session("UserCode")
                                 .OtherDiagnosis = txtOtherDiagnosis.Value
-                                .IPD_disc = verifydate
+                                .IPD_disc = DischargeDate
                                 dtGetPatAge = objDischargeDiagnosisBll.GetPatAge(Request("pt_no"))
                                 If dtGetPatAge.Rows.Count > 0 Then
                                     .DayAge = dtGetPatAge.Rows(0)("PTN_DAYAGE")
@@ -1179,7 +1174,6 @@ Partial Class EMR_ConsultDiagnosis
         Dim drSettings As New DoctorSettingsDto
         Dim boolSave As Boolean = False
         Dim i As Integer
-        Dim diagnosisLevel As String
         Try
             drSettings = bllSettings.GetDoctorSettings(Request("DoCode"))
             If Request("CallFrom") = "InsuranceDL" Or Request("CallFrom") = "EclaimDL" Then
@@ -1187,7 +1181,6 @@ Partial Class EMR_ConsultDiagnosis
             Else
                 If drSettings.DoctorDiagMandatory = "Y" Then
                     For i = 0 To rptItemSelection.Items.Count - 1
-                        diagnosisLevel = CType(rptItemSelection.Items(i).FindControl("cmbLevel"), HtmlSelect).Value
                         If CType(rptItemSelection.Items(i).FindControl("cmbLevel"), HtmlSelect).Value = "1" Then
                             boolSave = True : Return boolSave
                         End If
