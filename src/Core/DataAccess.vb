@@ -126,9 +126,9 @@ Namespace Cylaza.Mediware.CAS.Core
             Return Nothing
         End Function
 
-        ''' <summary>"W" (from medical records) when level1 is "W", else "E" (from the EMR).</summary>
-        Public Shared Function DataFrom(ByVal level1 As String) As String
-            If Text(level1).ToUpperInvariant() = "W" Then Return "W"
+        ''' <summary>"W" (from medical records) when source is "W", else "E" (from the EMR).</summary>
+        Public Shared Function DataFrom(ByVal source As String) As String
+            If Text(source).ToUpperInvariant() = "W" Then Return "W"
             Return "E"
         End Function
     End Class

@@ -95,11 +95,11 @@ Namespace Cylaza.Mediware.CAS.Core
         ''' diagnosis text, ages, user, hospital; inserted or updated) and makes the visit's coded
         ''' diagnoses for that doctor (OP_DIAGNOSIS) the given list: ICDs not in it are deleted,
         ''' the others updated or inserted; a verification keeps its user and date unless new ones
-        ''' are given. level1 "W" marks the data as from medical records (else from the EMR).
-        ''' regPhoneNo, atageType, atagetyp, aage and n are not used (the page passes them empty).
-        ''' False, with nothing saved, on any error.
+        ''' are given. source "W" marks the data as from medical records (else from the EMR).
+        ''' regPhoneNo, atageType, atagetyp, aage and n are not used (the page passes them empty,
+        ''' n as 0). False, with nothing saved, on any error.
         ''' </summary>
-        Public Function Save(ByVal list As List(Of DiagnosisDto), ByVal consult As OpConsultDto, ByVal level1 As String, ByVal regPhoneNo As String,
+        Public Function Save(ByVal list As List(Of DiagnosisDto), ByVal consult As OpConsultDto, ByVal source As String, ByVal regPhoneNo As String,
                              ByVal atageType As String, ByVal atagetyp As String, ByVal aage As String, ByVal n As Integer) As Boolean
             Try
                 If consult Is Nothing Then Throw New ArgumentNullException("consult")
@@ -107,7 +107,7 @@ Namespace Cylaza.Mediware.CAS.Core
                 Dim doCode As String = DataAccess.Text(consult.DoctorCode)
                 Dim ptNo As String = DataAccess.Text(consult.PatientNo)
                 If visitNo.Length = 0 OrElse doCode.Length = 0 OrElse ptNo.Length = 0 Then Throw New ArgumentException("The visit, doctor and patient are required.")
-                Dim dataFrom As String = DataAccess.DataFrom(level1)
+                Dim dataFrom As String = DataAccess.DataFrom(source)
                 Dim stamp As String = DataAccess.IsoDateTime(DateTime.Now)
 
                 Using cn As SqliteConnection = DataAccess.OpenConnection()

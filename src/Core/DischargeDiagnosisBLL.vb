@@ -52,11 +52,11 @@ Namespace Cylaza.Mediware.CAS.Core
         ''' the admission's summary (DSC_DIAGNOSIS the other-diagnosis text, not approved) with the
         ''' diagnoses of DischargeDiagList. mode "E": updates summary DSSlNo and makes its diagnoses
         ''' the list (ICDs not in it deleted, the others updated or inserted; a verification keeps
-        ''' its user and date unless new ones are given). The text is stored as given. level1 "W"
+        ''' its user and date unless new ones are given). The text is stored as given. source "W"
         ''' marks the summary as from medical records; atageType, atagetyp, aage and n are not used
-        ''' (the page passes them empty). False, with nothing saved, on any error.
+        ''' (the page passes them empty, n as 0). False, with nothing saved, on any error.
         ''' </summary>
-        Public Function SaveEditDischargeDiagnosis(ByVal mast As DischargeDiagnosisMastDto, ByVal mode As String, ByVal level1 As String,
+        Public Function SaveEditDischargeDiagnosis(ByVal mast As DischargeDiagnosisMastDto, ByVal mode As String, ByVal source As String,
                                                    ByVal atageType As String, ByVal atagetyp As String, ByVal aage As String, ByVal n As Integer) As Boolean
             Try
                 If mast Is Nothing Then Throw New ArgumentNullException("mast")
@@ -66,7 +66,7 @@ Namespace Cylaza.Mediware.CAS.Core
                 Dim editMode As String = DataAccess.Text(mode).ToUpperInvariant()
                 Dim other As String = If(mast.OtherDiagnosis, "")
                 Dim stamp As String = DataAccess.IsoDateTime(DateTime.Now)
-                Dim dataFrom As String = DataAccess.DataFrom(level1)
+                Dim dataFrom As String = DataAccess.DataFrom(source)
 
                 Using cn As SqliteConnection = DataAccess.OpenConnection()
                     Using tr As SqliteTransaction = cn.BeginTransaction()
@@ -131,7 +131,7 @@ Namespace Cylaza.Mediware.CAS.Core
                                 DataAccess.P("@Cat", DataAccess.TextOrNull(item.DGCAT_CODE)),
                                 DataAccess.P("@Verify", verify), DataAccess.P("@VerifyUser", DataAccess.TextOrNull(item.DDC_VERIFYUSCODE)),
                                 DataAccess.P("@VerifyDate", DataAccess.IsoDate(item.DDC_VERIFYDATE)),
-                                DataAccess.P("@DataFrom", DataAccess.DataFrom(If(DataAccess.Text(item.DATAFROM).Length > 0, item.DATAFROM, level1))),
+                                DataAccess.P("@DataFrom", DataAccess.DataFrom(If(DataAccess.Text(item.DATAFROM).Length > 0, item.DATAFROM, source))),
                                 DataAccess.P("@UsCode", DataAccess.TextOrNull(If(item.US_CODE, mast.US_CODE))), DataAccess.P("@Stamp", stamp)}
                             If existing.ContainsKey(code) Then
                                 prms.Add(DataAccess.P("@Slno", existing(code)))
