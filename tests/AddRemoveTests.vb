@@ -1,4 +1,4 @@
-''' <summary>Jobs 2 and 3: adding a diagnosis from the footer, and removing one.</summary>
+''' <summary>Adding a diagnosis from the footer, and removing one.</summary>
 <Collection("Site")>
 Public Class AddRemoveTests
     Private ReadOnly _site As SiteFixture

@@ -1,4 +1,4 @@
-''' <summary>Job 7: a discharge summary held open by one user.</summary>
+''' <summary>A discharge summary held open by one user.</summary>
 <Collection("Site")>
 Public Class DischargeHoldTests
     Private ReadOnly _site As SiteFixture

@@ -1,4 +1,4 @@
-''' <summary>Job 1: opening the page lists the patient's diagnoses (and job 9: show all).</summary>
+''' <summary>Opening the page lists the patient's diagnoses, and sets the show-all switch.</summary>
 <Collection("Site")>
 Public Class OpenPageTests
     Private ReadOnly _site As SiteFixture

@@ -1,4 +1,4 @@
-''' <summary>Jobs 5 and 6: other diagnoses as a table, and adding them from the template list.</summary>
+''' <summary>Other diagnoses as a table, and adding them from the template list.</summary>
 <Collection("Site")>
 Public Class OtherDiagnosisTests
     Private ReadOnly _site As SiteFixture

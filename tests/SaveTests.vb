@@ -1,4 +1,4 @@
-''' <summary>Jobs 4 and 8: saving per module with its checks, and resolving a diagnosis.</summary>
+''' <summary>Saving per module with its checks, and resolving a diagnosis.</summary>
 <Collection("Site")>
 Public Class SaveTests
     Private ReadOnly _site As SiteFixture

@@ -1,4 +1,4 @@
-''' <summary>Job 9: the ICD search and the favourite mark served to the page's script.</summary>
+''' <summary>The ICD search and the favourite mark served to the page's script.</summary>
 <Collection("Site")>
 Public Class ServiceTests
     Private ReadOnly _site As SiteFixture
